@@ -21,6 +21,14 @@ Public Class Form1Tests
         Return window
     End Function
 
+    'a window whose client is connected to its own started server
+    Private Function OpenConnectedWindow() As Form1
+        Dim window = OpenWindow()
+        StartServer(window)
+        Connect(window)
+        Return window
+    End Function
+
     Private Shared Function FreePort() As Integer
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
@@ -124,9 +132,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ClientMessageReachesTheServerWithItsSender()
-        Dim window = OpenWindow()
-        StartServer(window)
-        Connect(window)
+        Dim window = OpenConnectedWindow()
         SendAndWait(window, "CLNT", "hello server", window, "ListBox2")
 
         Dim line = Regex.Match(Items(window, "ListBox2").Single(), "^127\.0\.0\.1 send : hello server \| Client sending port : (\d+)$")
@@ -136,10 +142,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ServerMessageReachesEveryConnectedClient()
-        Dim serverWindow = OpenWindow()
+        Dim serverWindow = OpenConnectedWindow()
         Dim otherWindow = OpenWindow()
-        StartServer(serverWindow)
-        Connect(serverWindow)
         Connect(otherWindow)
         SendAndWait(serverWindow, "CLNT", "first", serverWindow, "ListBox2")
         SendAndWait(otherWindow, "CLNT", "second", serverWindow, "ListBox2") 'both clients are accepted
@@ -151,9 +155,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub EachListKeepsTheSixLatestMessages()
-        Dim window = OpenWindow()
-        StartServer(window)
-        Connect(window)
+        Dim window = OpenConnectedWindow()
         For message = 1 To 7
             SendAndWait(window, "CLNT", "c" & message, window, "ListBox2")
             SendAndWait(window, "SRV", "s" & message, window, "ListBox1")
