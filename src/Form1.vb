@@ -24,6 +24,10 @@ Public Class Form1
             ' the client only connects to the loopback address, so the server must run on this
             ' machine; both port boxes default to 5000 and allow 1 to 65535
             Myclient.Client_Connect("127.0.0.1", CLNTportUpDown.Value) 'connect the client to the server, server must have been started already !
+            If Not Myclient.ConnectionActive Then
+                MessageBox.Show("Error connecting to server")
+                Exit Sub
+            End If
 
             'since we want to implement a fully event driven structure, subscribe to the NewDataAvailableEvent
             'this event will be raised every time some TCP data has been received.
@@ -149,6 +153,8 @@ Public Class Form1
                     ' clearing the reference forces a new server instance on the next Start
                     MyServer = Nothing
                 End If
+                'unsubscribe from the event, so the next Start does not subscribe the same handler twice
+                If Not IsNothing(MyServer) Then RemoveHandler MyServer.NewDataAvailable, AddressOf SRVmultithreadedRecieve
 
                 SRVconnectBtn.Text = "Start"
                 SetControls_SRV(True)
